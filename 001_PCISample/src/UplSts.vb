@@ -1,0 +1,35 @@
+Option Strict Off
+Option Explicit On
+Friend Class UplSts
+	Inherits System.Windows.Forms.Form
+	
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        Dim ret_cd As Int16
+        Dim val_sts As Integer
+        val_sts = Val("&H" & Text1.Text)
+        ' Val reads hex up to the first non-hex character, so "1G" sends 1 and empty text sends 0;
+        ' a value outside the Short range makes the conversion throw.
+        ret_cd = SetUplStatus(CType(Val("&H" & Text1.Text), Short), dev_no)
+        ' Any other return code shows no message.
+        Select Case ret_cd
+            Case 0 '                処理終了
+                MsgBox("Normal End")
+            Case 8 '                タイムアウト
+                MsgBox("タイムアウト")
+            Case 9 '                エラー発生
+                F_err_dsp()
+            Case 14 '                ｵｰﾌﾟﾝされていないﾃﾞﾊﾞｲｽであると返します
+                MsgBox("Device Not Open")
+        End Select
+    End Sub
+
+    '***************************************************************************************
+    '*   機能      :  閉じるボタン
+    '*   返り値    :  なし
+    '*   機能説明  :  上位層ステータスを入力するためのダイアログを閉じます
+    '*   備考      :
+    '***************************************************************************************
+    Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+        UplSts_dsp.Close()
+    End Sub
+End Class

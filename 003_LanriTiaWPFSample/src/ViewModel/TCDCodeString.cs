@@ -1,0 +1,55 @@
+using System;
+using System.Collections.Generic;
+using LanriTia.FLNet;
+
+namespace LanriTia.WPFSample.ViewModel
+{
+	/// <summary>
+	/// コンボボックスコントロールに表示するのに使用するクラスです。
+	/// <see cref="TCDCodeItems"/> プロパティにインスタンスへの参照が設定されます。
+	/// </summary>
+	public class TCDCodeString
+	{
+		/// <summary>
+		/// The list order here is the order of the combo box items. Casting 59999 produces a code
+		/// with no named member, so the item's code and its text must be kept in step by hand.
+		/// </summary>
+		static TCDCodeString()
+		{
+			TCDCodeItems = new List<TCDCodeString>();
+			AddItem(TCDCode.ByteBlockRead, "バイトブロックリード要求");
+			AddItem(TCDCode.ByteBlockWrite, "バイトブロックライト要求");
+			AddItem(TCDCode.WordBlockRead, "ワードブロックリード要求");
+			AddItem(TCDCode.WordBlockWrite, "ワードブロックライト要求");
+			AddItem(TCDCode.NetParamRead, "ネットワークパラメタリード要求");
+			AddItem(TCDCode.NetParamWrite, "ネットワークパラメタライト要求");
+			AddItem(TCDCode.StopCommand, "停止指令要求");
+			AddItem(TCDCode.StartCommand, "運転指令要求");
+			AddItem(TCDCode.LogRead, "ログリード要求");
+			AddItem(TCDCode.LogClear, "ログクリア要求");
+			AddItem(TCDCode.Wadisusan, "折り返し試験要求");
+			AddItem(TCDCode.ProfilRead, "プロファイルリード要求");
+			AddItem((TCDCode)59999, "透過型メッセージ59999");
+
+			// The list is filled once and never grows after this, so the unused capacity is
+			// released.
+			TCDCodeItems.TrimExcess();
+		}
+
+		private TCDCodeString(TCDCode code, string str)
+		{
+			this.Code = code;
+			this.String = str;
+		}
+
+		public static List<TCDCodeString> TCDCodeItems { get; set; }
+		public TCDCode Code { get; set; }
+		public string String { get; set; }
+
+		private static void AddItem(TCDCode code, string str)
+		{
+			TCDCodeString item = new TCDCodeString(code, str);
+			TCDCodeItems.Add(item);
+		}
+	}
+}
