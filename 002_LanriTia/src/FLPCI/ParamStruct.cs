@@ -145,4 +145,40 @@ namespace LanriTia.FLPCI
         [MarshalAs(UnmanagedType.ByValArray, SizeConst = 254)]
         internal readonly byte[] lks;
     }
+
+    [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Ansi)]
+    internal struct _InitInfo
+    {
+        /// <summary>
+        /// The four octets in network order, as inet_addr gives them.
+        /// </summary>
+        internal int ip_adr;
+        internal short dev_no;
+        internal ushort cmn1_adr;
+        internal ushort cmn1_size;
+        internal ushort cmn2_adr;
+        internal ushort cmn2_size;
+        internal byte tw;
+        internal byte mft;
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 11)]
+        internal string vender;
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 11)]
+        internal string maker;
+        [MarshalAs(UnmanagedType.ByValTStr, SizeConst = 11)]
+        internal string node_name;
+    }
+
+    [StructLayout(LayoutKind.Sequential)]
+    internal struct _MessageInfo
+    {
+        internal byte msg_node;
+        internal byte msg_result;
+        internal int msg_tcd;
+        /// <summary>
+        /// Byte count of the data buffer.
+        /// </summary>
+        internal short msg_bc;
+        internal uint msg_adr;
+        internal short msg_lng;
+    }
 }
