@@ -22,7 +22,7 @@ namespace LanriTia.WPFSample.Model
         {
             this.ModelMain = modelMain;
 
-            ModelName = FLPCIModel.Unknown;
+            ModelName = FLPCIModel.None;
             FirmVersion = 0;
         }
 
@@ -86,7 +86,7 @@ namespace LanriTia.WPFSample.Model
 
         public void UpdateFirmVersion()
         {
-            // With no open board the fields fall back to Unknown and 0, the same values the
+            // With no open board the fields fall back to None and 0, the same values the
             // constructor sets.
             if (this.modelMain.FLPCI != null)
             {
@@ -96,7 +96,7 @@ namespace LanriTia.WPFSample.Model
             }
             else
             {
-                ModelName = FLPCIModel.Unknown;
+                ModelName = FLPCIModel.None;
                 FirmVersion = 0;
             }
         }

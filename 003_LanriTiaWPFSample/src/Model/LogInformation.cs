@@ -93,7 +93,7 @@ namespace LanriTia.WPFSample.Model
                             // You can get log information as log memory message.
 
                             // Create message to get log information from remote node
-                            var requestMessage = new MessageInfo(nodeNumber, ResultCode.Success, 0xFDF5, 0, 0, 0, new byte[] { });
+                            var requestMessage = new MessageInfo(nodeNumber, ResultCode.Normal, 0xFDF5, 0, 0, 0, new byte[] { });
                             modelMain.FLPCI.WriteMessage(requestMessage, true);
 
                             // Get response message

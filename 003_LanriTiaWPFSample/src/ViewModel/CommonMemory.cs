@@ -20,8 +20,8 @@ namespace LanriTia.WPFSample.ViewModel
         /// </summary>
         private ushort[] commonAddress = new ushort[3];
         /// <summary>
-        /// This array is shared with FLNetUtil.CommonSizeMax, so edits to commonSize are written
-        /// into that same array.
+        /// FLNetUtil.CommonSizeMax gives out a fresh array on each read, so edits to commonSize stay
+        /// in this copy and never change the library's limits.
         /// </summary>
         private ushort[] commonSize = FLNetUtil.CommonSizeMax;
         /// <summary>

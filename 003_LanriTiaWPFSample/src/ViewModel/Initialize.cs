@@ -39,7 +39,7 @@ namespace LanriTia.WPFSample.ViewModel
         public Initialize(ModelMain model, ViewModelMain viewModelMain)
         {
             boardNumber = 1;
-            speed = Speed.Mbps10;
+            speed = Speed._10Mbps;
             // IPAddressStr is assigned through its setter so ipAddress is never null; the getter
             // would throw on a null address.
             IPAddressStr = "192.168.250.1";
@@ -134,12 +134,12 @@ namespace LanriTia.WPFSample.ViewModel
         /// </remarks>
         public bool _10MbpsSelected
         {
-            get { return speed == Speed.Mbps10; }
+            get { return speed == Speed._10Mbps; }
             set
             {
                 if (value)
                 {
-                    speed = Speed.Mbps10;
+                    speed = Speed._10Mbps;
                 }
             }
         }
@@ -148,17 +148,17 @@ namespace LanriTia.WPFSample.ViewModel
         /// 100Mbpsでの通信を行うかどうかを取得・設定します。
         /// </summary>
         /// <remarks>
-        /// <c>true</c>が設定された場合のみ、Speed.Mbps100をViewModelの変数に設定しています。<br />
+        /// <c>true</c>が設定された場合のみ、Speed._100MbpsをViewModelの変数に設定しています。<br />
         /// このように実装すると、ラジオボタンの選択値をバインドすることができます。
         /// </remarks>
         public bool _100MbpsSelected
         {
-            get { return speed == Speed.Mbps100; }
+            get { return speed == Speed._100Mbps; }
             set
             {
                 if (value)
                 {
-                    speed = Speed.Mbps100;
+                    speed = Speed._100Mbps;
                 }
             }
         }
@@ -167,17 +167,17 @@ namespace LanriTia.WPFSample.ViewModel
         /// 10M/100Mbpsでの通信を行うかどうかを取得・設定します。
         /// </summary>
         /// <remarks>
-        /// <c>true</c>が設定された場合のみ、Speed.Mbps10_100をViewModelの変数に設定しています。<br />
+        /// <c>true</c>が設定された場合のみ、Speed.AutoNegotiationをViewModelの変数に設定しています。<br />
         /// このように実装すると、ラジオボタンの選択値をバインドすることができます。
         /// </remarks>
         public bool AutoNegotiationSelected
         {
-            get { return speed == Speed.Mbps10_100; }
+            get { return speed == Speed.AutoNegotiation; }
             set
             {
                 if (value)
                 {
-                    speed = Speed.Mbps10_100;
+                    speed = Speed.AutoNegotiation;
                 }
             }
         }

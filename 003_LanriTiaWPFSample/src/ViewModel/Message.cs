@@ -62,9 +62,9 @@ namespace LanriTia.WPFSample.ViewModel
 				this.canSendMessage = false;
 				this.MessageToViewList = new ObservableCollection<MessageToView>();
 			}
-			// The request being edited starts at node 1 with the Wadisusan code, zero sizes and
-			// address, and empty data. ResetMessage rebuilds the same default.
-			this.message = new MessageInfo(1, ResultCode.ResMsgOK, (ushort)TCDCode.Wadisusan, 0, 0, 0, new byte[0]);
+			// The request being edited starts at node 1 with the MessageLoopbackReq code, zero sizes
+			// and address, and empty data. ResetMessage rebuilds the same default.
+			this.message = new MessageInfo(1, ResultCode.Normal, (ushort)TCDCode.MessageLoopbackReq, 0, 0, 0, new byte[0]);
 		}
 
 		public event System.ComponentModel.PropertyChangedEventHandler ModelPropertyChanged;
@@ -181,7 +181,7 @@ namespace LanriTia.WPFSample.ViewModel
 				}
 				catch (ArgumentException)
 				{
-					return TCDCode.Wadisusan;
+					return TCDCode.MessageLoopbackReq;
 				}
 			}
 
@@ -326,7 +326,7 @@ namespace LanriTia.WPFSample.ViewModel
 
 		private void ResetMessage()
 		{
-			this.message = new MessageInfo(1, ResultCode.ResMsgOK, (ushort)TCDCode.Wadisusan, 0, 0, 0, new byte[0]);
+			this.message = new MessageInfo(1, ResultCode.Normal, (ushort)TCDCode.MessageLoopbackReq, 0, 0, 0, new byte[0]);
 			this.RaisePropertyChanged("SendNode");
 			this.RaisePropertyChanged("SendTCD");
 			this.RaisePropertyChanged("SendBSize");

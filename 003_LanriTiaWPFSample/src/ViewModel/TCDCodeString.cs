@@ -17,18 +17,18 @@ namespace LanriTia.WPFSample.ViewModel
 		static TCDCodeString()
 		{
 			TCDCodeItems = new List<TCDCodeString>();
-			AddItem(TCDCode.ByteBlockRead, "バイトブロックリード要求");
-			AddItem(TCDCode.ByteBlockWrite, "バイトブロックライト要求");
-			AddItem(TCDCode.WordBlockRead, "ワードブロックリード要求");
-			AddItem(TCDCode.WordBlockWrite, "ワードブロックライト要求");
-			AddItem(TCDCode.NetParamRead, "ネットワークパラメタリード要求");
-			AddItem(TCDCode.NetParamWrite, "ネットワークパラメタライト要求");
-			AddItem(TCDCode.StopCommand, "停止指令要求");
-			AddItem(TCDCode.StartCommand, "運転指令要求");
-			AddItem(TCDCode.LogRead, "ログリード要求");
-			AddItem(TCDCode.LogClear, "ログクリア要求");
-			AddItem(TCDCode.Wadisusan, "折り返し試験要求");
-			AddItem(TCDCode.ProfilRead, "プロファイルリード要求");
+			AddItem(TCDCode.ByteBlockReadReq, "バイトブロックリード要求");
+			AddItem(TCDCode.ByteBlockWriteReq, "バイトブロックライト要求");
+			AddItem(TCDCode.WordBlockReadReq, "ワードブロックリード要求");
+			AddItem(TCDCode.WordBlockWriteReq, "ワードブロックライト要求");
+			AddItem(TCDCode.NetworkParameterReadReq, "ネットワークパラメタリード要求");
+			AddItem(TCDCode.NetworkParameterWriteReq, "ネットワークパラメタライト要求");
+			AddItem(TCDCode.StopReq, "停止指令要求");
+			AddItem(TCDCode.RunReq, "運転指令要求");
+			AddItem(TCDCode.LogDataReadReq, "ログリード要求");
+			AddItem(TCDCode.LogDataClearReq, "ログクリア要求");
+			AddItem(TCDCode.MessageLoopbackReq, "折り返し試験要求");
+			AddItem(TCDCode.ProfileReadReq, "プロファイルリード要求");
 			AddItem((TCDCode)59999, "透過型メッセージ59999");
 
 			// The list is filled once and never grows after this, so the unused capacity is
