@@ -170,22 +170,22 @@ Partial Friend Class MsgReceive
 				End If
 			Case &HFEB7
 				Text7.Text = "Node Name = "
-				' Names are 9 characters at offsets 0, 10 and 20.
-				For x = 0 To 8
+				' Names are 10 characters at offsets 0, 10 and 20.
+				For x = 0 To 9
 					d_name = d_name & Chr(msgrcv.msg_buf(x))
 				Next 
 				Text7.Text = Text7.Text & d_name
 				Text7.Text = Text7.Text & vbCrLf ' ノード名
 				
 				Text7.Text = Text7.Text & "Vender Name = "
-				For x = 10 To 18
+				For x = 10 To 19
 					v_name = v_name & Chr(msgrcv.msg_buf(x))
 				Next 
 				Text7.Text = Text7.Text & v_name
 				Text7.Text = Text7.Text & vbCrLf ' ベンダー名
 				
 				Text7.Text = Text7.Text & "Maker Name = "
-				For x = 20 To 28
+				For x = 20 To 29
 					k_name = k_name & Chr(msgrcv.msg_buf(x))
 				Next 
 				Text7.Text = Text7.Text & k_name
