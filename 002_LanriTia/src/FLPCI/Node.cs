@@ -583,11 +583,11 @@ namespace LanriTia.FLPCI
         /// <summary>
         /// 10Mbps/100Mbps を保持します。
         /// </summary>
-        public readonly Speed Speed;
+        public Speed Speed { get; private set; }
         /// <summary>
         /// 半二重/全二重を保持します。
         /// </summary>
-        public readonly Duplex Duplex;
+        public Duplex Duplex { get; private set; }
 
         internal SpeedInfo(uint speed, uint duplex)
         {

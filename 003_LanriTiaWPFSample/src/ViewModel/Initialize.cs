@@ -129,7 +129,7 @@ namespace LanriTia.WPFSample.ViewModel
         /// 10Mbpsでの通信を行うかどうかを取得・設定します。
         /// </summary>
         /// <remarks>
-        /// <c>true</c>が設定された場合のみ、Speed.Mbps10をViewModelの変数に設定しています。<br />
+        /// <c>true</c>が設定された場合のみ、Speed._10MbpsをViewModelの変数に設定しています。<br />
         /// このように実装すると、ラジオボタンの選択値をバインドすることができます。
         /// </remarks>
         public bool _10MbpsSelected
