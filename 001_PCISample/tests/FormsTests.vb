@@ -165,6 +165,16 @@ Public Class FormsTests
     End Sub
 
     <Fact>
+    Public Sub End_closes_the_board_and_the_main_form()
+        Run(Sub()
+                Init(1, 1)
+                menu.Command8.PerformClick()
+                Assert.Equal(14S, SetUplStatus(0, dev_no))
+                Assert.True(menu.IsDisposed)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Second_board_with_the_same_node_shows_the_error()
         Run(Sub()
                 Init(1, 1)
