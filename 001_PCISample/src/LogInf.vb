@@ -56,6 +56,8 @@ Friend Class LogInf
         Dim pd As PrintDocument = New PrintDocument
         AddHandler pd.PrintPage, AddressOf pd_PrintPage
         pd.Print()
+        pd.Dispose()
+        printFont.Dispose()
 
     End Sub
 

@@ -319,7 +319,7 @@ Module Module1
         End If
 
         ' ÕﬁŸ›≤›.......
-        While e.MarginBounds.Height > Y + printFont.Height AndAlso printPosition < printText.Length
+        While e.MarginBounds.Bottom > Y + printFont.Height AndAlso printPosition < printText.Length
             Str = ""
             While True
                 ' A LF, or the end of the text, ends the line; it is stepped past and never drawn.

@@ -82,7 +82,7 @@ Partial Friend Class MsgReceive
 		Dim d_name As String
 		Dim v_name As String
 		Dim k_name As String
-		Dim val_buf As Short
+		Dim val_buf As Integer
 		
 		' 受信
 		msg_cnt = 1
@@ -136,7 +136,6 @@ Partial Friend Class MsgReceive
 				Text7.Text = "Parameter Flag = " & Str(msgrcv.msg_buf(1)) & vbCrLf ' 共通エリア
 				Text7.Text = Text7.Text & "Common1_addr = "
 				' Two-byte fields are little-endian: buf(2)=34h, buf(3)=12h gives 1234h = 4660.
-				' val_buf is Short, so values above 32767 do not fit.
 				val_buf = msgrcv.msg_buf(3) * 256 + msgrcv.msg_buf(2)
 				Text7.Text = Text7.Text & Str(val_buf) & vbCrLf
 				Text7.Text = Text7.Text & "Common1_size = "
@@ -286,14 +285,13 @@ Partial Friend Class MsgReceive
 		
 		Text7.Text = " "
 		x = 0
-		' Do...Loop While tests after the body, so it needs msg_bc > 0 (callers check this) and
-		' msg_bc even; an odd count steps x past y.
+		' Do...Loop While tests after the body, so it needs msg_bc > 0 (callers check this); with
+		' an odd count the last word takes the byte that follows the data.
 		Do 
-			' Hex does not pad to two digits, so bytes 0Ah, 05h show as "A5H" rather than "0A05H";
-			' buf(x) is printed first.
-			Text7.Text = Text7.Text & " " & Hex(msgrcv.msg_buf(x)) & Hex(msgrcv.msg_buf(x + 1)) & "H"
+			' Each byte shows as two hex digits, buf(x) first: bytes 0Ah, 05h show as "0A05H".
+			Text7.Text = Text7.Text & " " & msgrcv.msg_buf(x).ToString("X2") & msgrcv.msg_buf(x + 1).ToString("X2") & "H"
 			x = x + 2
-		Loop While x <> y
+		Loop While x < y
 		w_dsp = 1
 	End Function
 	
@@ -306,11 +304,12 @@ Partial Friend Class MsgReceive
 		
 		Text7.Text = " "
 		x = 0
-		' Needs msg_bc > 0 and a multiple of 4, since x only stops when it equals y exactly.
+		' Needs msg_bc > 0; a count that is not a multiple of 4 fills the last longword with the
+		' bytes that follow the data.
 		Do 
-			Text7.Text = Text7.Text & " " & Hex(msgrcv.msg_buf(x)) & Hex(msgrcv.msg_buf(x + 1)) & Hex(msgrcv.msg_buf(x + 2)) & Hex(msgrcv.msg_buf(x + 3)) & "H"
+			Text7.Text = Text7.Text & " " & msgrcv.msg_buf(x).ToString("X2") & msgrcv.msg_buf(x + 1).ToString("X2") & msgrcv.msg_buf(x + 2).ToString("X2") & msgrcv.msg_buf(x + 3).ToString("X2") & "H"
 			x = x + 4
-		Loop While x <> y
+		Loop While x < y
 		l_dsp = 1
 	End Function
 	
@@ -395,6 +394,8 @@ Partial Friend Class MsgReceive
 		
 		' 印刷処理
 		pd.Print()
+		pd.Dispose()
+		printFont.Dispose()
 		
 	End Sub
 	
@@ -435,7 +436,7 @@ Partial Friend Class MsgReceive
 		x = 0
 		y = msg_prm.msg_bc
 		Do
-			pstr = Hex(msgrcv.msg_buf(x)) & Hex(msgrcv.msg_buf(x + 1)) & " "
+			pstr = msgrcv.msg_buf(x).ToString("X2") & msgrcv.msg_buf(x + 1).ToString("X2") & " "
 			prn_str = prn_str & pstr
 			w = w + 1
 			If w = 16 Then
@@ -443,7 +444,7 @@ Partial Friend Class MsgReceive
 				w = 0
 			End If
 			x = x + 2
-		Loop While x <> y
+		Loop While x < y
 		
 		w_prn = 1
 	End Function
@@ -459,7 +460,7 @@ Partial Friend Class MsgReceive
 		x = 0
 		y = msg_prm.msg_bc
 		Do
-			pstr = Hex(msgrcv.msg_buf(x)) & Hex(msgrcv.msg_buf(x + 1)) & Hex(msgrcv.msg_buf(x + 2)) & Hex(msgrcv.msg_buf(x + 3)) & " "
+			pstr = msgrcv.msg_buf(x).ToString("X2") & msgrcv.msg_buf(x + 1).ToString("X2") & msgrcv.msg_buf(x + 2).ToString("X2") & msgrcv.msg_buf(x + 3).ToString("X2") & " "
 			prn_str = prn_str & pstr
 			w = w + 1
 			If w = 16 Then
@@ -467,7 +468,7 @@ Partial Friend Class MsgReceive
 				w = 0
 			End If
 			x = x + 4
-		Loop While x <> y
+		Loop While x < y
 		
 		l_prn = 1
 	End Function

@@ -6,10 +6,15 @@ Friend Class UplSts
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Dim ret_cd As Int16
         Dim val_sts As Integer
-        val_sts = Val("&H" & Text1.Text)
         ' Val reads hex up to the first non-hex character, so "1G" sends 1 and empty text sends 0;
-        ' a value outside the Short range makes the conversion throw.
-        ret_cd = SetUplStatus(CType(Val("&H" & Text1.Text), Short), dev_no)
+        ' a value past 16 bits is a parameter error.
+        Try
+            val_sts = Val("&H" & Text1.Text)
+            ret_cd = SetUplStatus(CType(Val("&H" & Text1.Text), Short), dev_no)
+        Catch ex As OverflowException
+            MsgBox("パラメタエラー")
+            Exit Sub
+        End Try
         ' Any other return code shows no message.
         Select Case ret_cd
             Case 0 '                処理終了

@@ -39,8 +39,11 @@ Public Class FormsTests
                                Next
                            End Sub
         t.Start()
-        b.PerformClick()
-        t.Dispose()
+        Try
+            b.PerformClick()
+        Finally
+            t.Dispose()
+        End Try
         Return seen
     End Function
 
@@ -115,6 +118,8 @@ Public Class FormsTests
                 menu.Command5.PerformClick()
                 UplSts_dsp.Text1.Text = "8001"
                 Assert.Equal({"Normal End"}, Click(UplSts_dsp.Command1))
+                UplSts_dsp.Text1.Text = "10000"
+                Assert.Equal({"パラメタエラー"}, Click(UplSts_dsp.Command1))
                 UplSts_dsp.Command2.PerformClick()
                 Assert.True(UplSts_dsp.IsDisposed)
                 menu.Command2.PerformClick()
@@ -145,6 +150,29 @@ Public Class FormsTests
                 menu.Command7.PerformClick()
                 Click(MsgReceive_dsp.Command3)
                 Assert.Equal({"FEBFH", "  1112H 1314H"}, {MsgReceive_dsp.Text1.Text, MsgReceive_dsp.Text7.Text})
+            End Sub)
+    End Sub
+
+    ' A byte count that is not a whole number of words or longwords: the last one is shown and
+    ' formatted for printing with the byte that follows, and the loops stop.
+    <Fact>
+    Public Sub Odd_byte_counts_are_shown_and_formatted_for_print()
+        Run(Sub()
+                Dim prn As Func(Of String, String) = Function(name)
+                                                         MsgReceive_dsp.prn_str = ""
+                                                         GetType(MsgReceive).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(MsgReceive_dsp, Nothing)
+                                                         Return MsgReceive_dsp.prn_str
+                                                     End Function
+                Init(1, 1)
+                menu.Command7.PerformClick()
+                Send("1", "100", "3")
+                Click(MsgReceive_dsp.Command3)
+                Assert.Matches("^  1112H 13[0-9A-F]{2}H$", MsgReceive_dsp.Text7.Text)
+                Assert.Matches("^1112 13[0-9A-F]{2} $", prn("w_prn"))
+                Send("1", "FEBD", "6")
+                Click(MsgReceive_dsp.Command3)
+                Assert.Matches("^  11121314H 1516[0-9A-F]{4}H$", MsgReceive_dsp.Text7.Text)
+                Assert.Matches("^11121314 1516[0-9A-F]{4} $", prn("l_prn"))
             End Sub)
     End Sub
 
