@@ -261,17 +261,25 @@ namespace LanriTia.WPFSample.Model
             this.CommonMemory.StopInterval();
             this.Message.StopComm();
 
-            // FLPCIのインスタンスがnullに成る前に変数にセットしても
-            // 無効に成っているため、メソッドでボードをリセットする
-            FLPCIClass.ResetAllDevice(board);
+            // Like CloseDevice, the reset runs under the lock the polling models take, and
+            // commands are refused until it ends.
+            lock (this)
+            {
+                this.CanAcceptCommand = false;
 
-            // Exceptions from ResetAllDevice are not caught here. They propagate and leave FLPCI,
-            // NodeNumber and NodeInitInfo unchanged.
-            this.FLPCI = null;
-            this.NodeNumber = 0;
-            this.NodeInitInfo = null;
+                // FLPCIのインスタンスがnullに成る前に変数にセットしても
+                // 無効に成っているため、メソッドでボードをリセットする
+                FLPCIClass.ResetAllDevice(board);
 
-            this.ErrorMessageToViewModel = "FLPCI reseted.";
+                // Exceptions from ResetAllDevice are not caught here. They propagate and leave
+                // FLPCI, NodeNumber and NodeInitInfo unchanged.
+                this.FLPCI = null;
+                this.NodeNumber = 0;
+                this.NodeInitInfo = null;
+
+                this.CanAcceptCommand = true;
+                this.ErrorMessageToViewModel = "FLPCI reseted.";
+            }
         }
 
         #region Finalize for IDisposable

@@ -114,6 +114,8 @@ namespace LanriTia.WPFSample.Model
 			int Interval = 3000;
 			lock (this)
 			{
+				// A timer already running is stopped and released before the new one replaces it.
+				StopInterval();
 				Update();
 
 				this.intervalTimer = new System.Timers.Timer(Interval);

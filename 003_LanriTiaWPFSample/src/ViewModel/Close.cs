@@ -50,8 +50,7 @@ namespace LanriTia.WPFSample.ViewModel
                 }
                 else
                 {
-                    // Without a model, Close stays disabled; ResetAll1 and ResetAll2 stay enabled
-                    // because CanResetAll always returns true.
+                    // Without a model, Close, ResetAll1 and ResetAll2 stay disabled.
                     canClose = false;
                 }
             }
@@ -143,8 +142,9 @@ namespace LanriTia.WPFSample.ViewModel
         /// </summary>
         public bool CanResetAll()
         {
-            // Reset is offered in every state, including before initialization and after close.
-            return true;
+            // With a model, reset is offered in every state, including before initialization and
+            // after close.
+            return model != null;
         }
 
         private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)

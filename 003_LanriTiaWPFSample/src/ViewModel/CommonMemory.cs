@@ -345,17 +345,12 @@ namespace LanriTia.WPFSample.ViewModel
             ObservableCollection<CommonData>[] commonDataList = { null, CommonDataList1, CommonDataList2 };
             for (byte i = 1; i < 3; i++)
             {
-                // This uses the same limits as MakeCommonDataList, so row j matches word
-                // address+j; changing the address or size without rebuilding the rows can index
-                // past the list.
-                for (int j = 0; j < commonSize[i]; j++)
+                // Each row built by MakeCommonDataList keeps its word address, so an address or
+                // size entered since then changes nothing until the rows are rebuilt.
+                for (int j = 0; j < commonDataList[i].Count; j++)
                 {
-                    if (commonAddress[i] + j >= FLNetUtil.CommonSizeMax[i])
-                    {
-                        break;
-                    }
-                    // This assumes commonMemory[i] was already filled and covers address+j.
-                    commonDataList[i][j].Data = commonMemory[i][commonAddress[i] + j];
+                    // This assumes commonMemory[i] was already filled; it covers the whole port.
+                    commonDataList[i][j].Data = commonMemory[i][commonDataList[i][j].Address];
                 }
             }
         }

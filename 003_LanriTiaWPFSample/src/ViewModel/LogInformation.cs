@@ -22,14 +22,14 @@ namespace LanriTia.WPFSample.ViewModel
 		}
 
 		/// <summary>
-		/// The node number starts at 1 and the update command stays disabled until the model
-		/// reports otherwise. A null model leaves the command disabled for good.
+		/// The node number starts at 1 and the update command starts as the model reports it. A
+		/// null model leaves the command disabled for good.
 		/// </summary>
 		public LogInformation(LanriTia.WPFSample.Model.LogInformation model)
 		{
+			this.canUpdateLogInfo = false;
 			this.Model = model;
 			this.nodeNumber = 1;
-			this.canUpdateLogInfo = false;
 		}
 
 		public Model.LogInformation Model

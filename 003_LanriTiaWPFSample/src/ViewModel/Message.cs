@@ -25,6 +25,7 @@ namespace LanriTia.WPFSample.ViewModel
 		private bool canStopComm;
 		private bool canSendMessage;
 		private ObservableCollection<MessageToView> messageToViewList;
+		private readonly object messageToViewListLock = new object();
 		private MessageInfo message;
 
 		public Message()
@@ -43,17 +44,13 @@ namespace LanriTia.WPFSample.ViewModel
 				this.MessageToViewList = CreateMessageToViewList(this.Model.ReceivedMessage);
 
 				this.ModelPropertyChanged += new System.ComponentModel.PropertyChangedEventHandler(this.OnListenerPropertyChanged);
-				// The property listener is added twice, here and again below with MessageArrived2.
-				// Every model property change is therefore delivered twice to ReceiveWeakEvent.
-				// Both deliveries go to ModelPropertyChanged, because the sender is a
-				// Model.Message.
+				// The model's property changes reach ReceiveWeakEvent once, through this listener.
 				System.ComponentModel.PropertyChangedEventManager.AddListener(this.Model, this, string.Empty);
 
 				this.MessageArrived += new System.Collections.Specialized.NotifyCollectionChangedEventHandler(this.OnListenerMessageArrived);
 				System.Collections.Specialized.CollectionChangedEventManager.AddListener(this.Model.ReceivedMessage, this);
 
 				this.MessageArrived2 += new System.ComponentModel.PropertyChangedEventHandler(this.OnListenerMessageArrived2);
-				System.ComponentModel.PropertyChangedEventManager.AddListener(this.Model, this, string.Empty);
 			}
 			else
 			{
@@ -80,10 +77,10 @@ namespace LanriTia.WPFSample.ViewModel
 			private set
 			{
 				this.messageToViewList = value;
-				// A new lock object is registered for each list. This lets WPF read the collection
-				// while items are added from a non-UI thread, which is how arriving messages reach
-				// it.
-				BindingOperations.EnableCollectionSynchronization(this.messageToViewList, new object());
+				// Every list is registered with the lock that is taken when items are added. This lets
+				// WPF read the collection while items are added from a non-UI thread, which is how
+				// arriving messages reach it.
+				BindingOperations.EnableCollectionSynchronization(this.messageToViewList, this.messageToViewListLock);
 				this.RaisePropertyChanged("MessageToViewList");
 			}
 		}
@@ -382,7 +379,10 @@ namespace LanriTia.WPFSample.ViewModel
 							id,
 							arrivedMessage.TimeSpan,
 							arrivedMessage.MessageInfo);
-						this.MessageToViewList.Add(messageToView);
+						lock (this.messageToViewListLock)
+						{
+							this.MessageToViewList.Add(messageToView);
+						}
 					}
 				}
 				break;
@@ -398,8 +398,8 @@ namespace LanriTia.WPFSample.ViewModel
 
 		private void OnListenerMessageArrived2(object sender, System.ComponentModel.PropertyChangedEventArgs e)
 		{
-			ObservableCollection<Model.Message.MessageToViewModel> target = (ObservableCollection<Model.Message.MessageToViewModel>)sender;
-			this.MessageToViewList = CreateMessageToViewList(target);
+			// The sender is the one message that changed, so the list is rebuilt from the model's.
+			this.MessageToViewList = CreateMessageToViewList(this.Model.ReceivedMessage);
 		}
 
 		private ObservableCollection<MessageToView> CreateMessageToViewList(ObservableCollection<Model.Message.MessageToViewModel> receivedMessage)
