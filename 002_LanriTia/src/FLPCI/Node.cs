@@ -222,7 +222,7 @@ namespace LanriTia.FLPCI
         /// </summary>
         internal NodeInfo(_NodeInfo nodeInf)
         {
-            Join = !(nodeInf.sanka == 0);
+            Join = nodeInf.sanka != 0;
             if (Join)
             {
                 Common1Address = nodeInf.cmn1_addr;
@@ -369,12 +369,12 @@ namespace LanriTia.FLPCI
         {
             // Bits 7 to 4 and 1 to 0 are decoded; bits 3 and 2 are ignored. For example, 0x61
             // gives FinishCommonMemoryConfig, EnableCommonMemoryData and Join.
-            DuplicateAddress = !((linkStatusByte & (1 << 7)) == 0);
-            FinishCommonMemoryConfig = !((linkStatusByte & (1 << 6)) == 0);
-            EnableCommonMemoryData = !((linkStatusByte & (1 << 5)) == 0);
-            UplError = !((linkStatusByte & (1 << 4)) == 0);
-            DisableComm = !((linkStatusByte & (1 << 1)) == 0);
-            Join = !((linkStatusByte & (1 << 0)) == 0);
+            DuplicateAddress = (linkStatusByte & (1 << 7)) != 0;
+            FinishCommonMemoryConfig = (linkStatusByte & (1 << 6)) != 0;
+            EnableCommonMemoryData = (linkStatusByte & (1 << 5)) != 0;
+            UplError = (linkStatusByte & (1 << 4)) != 0;
+            DisableComm = (linkStatusByte & (1 << 1)) != 0;
+            Join = (linkStatusByte & (1 << 0)) != 0;
         }
 
         /// <summary>
@@ -397,13 +397,13 @@ namespace LanriTia.FLPCI
         {
             // Bit 0 is not decoded. For example, 0x82 gives DuplicateNodeNumber and
             // FinishNodeInit.
-            DuplicateNodeNumber = !((myStatusByte & (1 << 7)) == 0);
-            OccurTokenWatchTimeout = !((myStatusByte & (1 << 6)) == 0);
-            UnableJoinNetwork = !((myStatusByte & (1 << 5)) == 0);
-            DuplicateCommon2Address = !((myStatusByte & (1 << 4)) == 0);
-            DuplicateCommon1Address = !((myStatusByte & (1 << 3)) == 0);
-            OccurParameterError = !((myStatusByte & (1 << 2)) == 0);
-            FinishNodeInit = !((myStatusByte & (1 << 1)) == 0);
+            DuplicateNodeNumber = (myStatusByte & (1 << 7)) != 0;
+            OccurTokenWatchTimeout = (myStatusByte & (1 << 6)) != 0;
+            UnableJoinNetwork = (myStatusByte & (1 << 5)) != 0;
+            DuplicateCommon2Address = (myStatusByte & (1 << 4)) != 0;
+            DuplicateCommon1Address = (myStatusByte & (1 << 3)) != 0;
+            OccurParameterError = (myStatusByte & (1 << 2)) != 0;
+            FinishNodeInit = (myStatusByte & (1 << 1)) != 0;
         }
 
         /// <summary>
@@ -571,7 +571,7 @@ namespace LanriTia.FLPCI
             {
                 throw new ArgumentOutOfRangeException("Model number");
             }
-            Model = (FLPCIModel)Enum.ToObject(typeof(FLPCIModel), modelNo);
+            Model = (FLPCIModel)modelNo;
         }
     }
 
@@ -597,13 +597,13 @@ namespace LanriTia.FLPCI
             {
                 throw new ArgumentOutOfRangeException("speed");
             }
-            this.Speed = (Speed)Enum.ToObject(typeof(Speed), speed);
+            this.Speed = (Speed)speed;
 
             if (!Enum.IsDefined(typeof(Duplex), duplex))
             {
                 throw new ArgumentOutOfRangeException("duplex");
             }
-            this.Duplex = (Duplex)Enum.ToObject(typeof(Duplex), duplex);
+            this.Duplex = (Duplex)duplex;
         }
     }
 }
