@@ -166,7 +166,7 @@ namespace LanriTia.WPFSample.Model
 			// or polling in the other models.
 			lock (this)
 			{
-				// MultithreadApartmentAttribute
+				// MTAThreadAttribute
 				// を付与していないため、ロック
 				// しておく
 				lock (this.ModelMain)
@@ -188,15 +188,14 @@ namespace LanriTia.WPFSample.Model
 
 					try
 					{
-						// The loop variable hides the Memory property. Each area is read from
-						// offset 0 for its full CommonSizeMax length.
-						for (Byte Memory = 1; Memory <= 2; ++Memory)
+						// Each area is read from offset 0 for its full CommonSizeMax length.
+						for (Byte area = 1; area <= 2; ++area)
 						{
-							this.Memory[Memory] =
+							this.Memory[area] =
 								this.ModelMain.FLPCI.ReadCyclicAbsolute(
-								Memory,
+								area,
 								0x0000,
-								(UInt16)FLNet.FLNetUtil.CommonSizeMax[Memory]);
+								FLNet.FLNetUtil.CommonSizeMax[area]);
 						}
 					}
 					catch (FLPCI.DLLException Exception)
@@ -213,7 +212,6 @@ namespace LanriTia.WPFSample.Model
 
 			// Raised only after both areas were read without an exception.
 			RaisePropertyChanged("Memory");
-			return;
 		}
 
 		/// <summary>
@@ -245,13 +243,11 @@ namespace LanriTia.WPFSample.Model
 		/// <param name="e">変更されたプロパティの情報</param>
 		private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)
 		{
-			string PropertyName = e.PropertyName;
-
-			switch (PropertyName)
+			switch (e.PropertyName)
 			{
 				// CanStopInterval depends only on the timer, so a change in ModelMain does not
 				// affect it.
-				case ("CanCallFLPCIMethod"):
+				case "CanCallFLPCIMethod":
 					this.RaisePropertyChanged("CanStartInterval");
 					this.RaisePropertyChanged("CanUpdate");
 					break;

@@ -103,7 +103,6 @@ namespace LanriTia.WPFSample.Model
 
         private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)
         {
-            var model = (ModelMain)sender;
             switch (e.PropertyName)
             {
                 // Other property names are ignored, so the firmware is re-read only when the

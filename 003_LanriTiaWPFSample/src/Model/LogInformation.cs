@@ -93,18 +93,18 @@ namespace LanriTia.WPFSample.Model
                             // You can get log information as log memory message.
 
                             // Create message to get log information from remote node
-                            var requestMessage = new MessageInfo(nodeNumber, ResultCode.Normal, 0xFDF5, 0, 0, 0, new byte[] { });
+                            var requestMessage = new MessageInfo(nodeNumber, ResultCode.Normal, (ushort)TCDCode.LogDataReadReq, 0, 0, 0, new byte[] { });
                             modelMain.FLPCI.WriteMessage(requestMessage, true);
 
                             // Get response message
                             MessageInfo responseMessage = null;
-                            // Messages whose TCD is not 0xFEBD are read and dropped until that
-                            // response arrives. The loop has no count limit, so it ends only on a
-                            // matching message or on an exception from ReadMessage.
+                            // Messages whose TCD is not LogDataReadRsp are read and dropped until
+                            // that response arrives. The loop has no count limit, so it ends only on
+                            // a matching message or on an exception from ReadMessage.
                             do
                             {
                                 responseMessage = modelMain.FLPCI.ReadMessage(true);
-                            } while (responseMessage.TCD != 0xFEBD);
+                            } while (responseMessage.TCD != (ushort)TCDCode.LogDataReadRsp);
 
                             // Convert log information
                             if (responseMessage.Data.Length != 512)
@@ -164,7 +164,6 @@ namespace LanriTia.WPFSample.Model
         /// </summary>
         private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)
         {
-            var modelMain = (ModelMain)sender;
             switch (e.PropertyName)
             {
                 case "CanCallFLPCIMethod":

@@ -190,7 +190,7 @@ namespace LanriTia.WPFSample.Model
 					//	0秒だと受信処理が回りすぎるのでスレッドが1つで受信処理が回って、描画でフリーズしたり、あるボタンが押せるかどうかを判定するプロパティが0秒ごとに回ることになって輻輳が発生してアプリケーションが重くなる/動かなくなる。
 					//	他の選択肢は、
 					//	1. 不定期にTimeoutExceptionを投げるようにAPI側を設計しなおす。
-					//	2. AppDomianを利用する。
+					//	2. AppDomainを利用する。
 					//	の2つでどちらもコストが考えられる。
 
 					//	送信する前にDLL側が
@@ -331,7 +331,6 @@ namespace LanriTia.WPFSample.Model
 		/// <param name="e">イベントの動きを表すパラメタ</param>
 		private void OnListenerPropertyChanged(Object sender, PropertyChangedEventArgs e)
 		{
-			var modelMain = (ModelMain)sender;
 			switch(e.PropertyName)
 			{
 				// Other property names from ModelMain are ignored.

@@ -17,7 +17,7 @@ namespace LanriTia.WPFSample.Model
         public readonly FLPCIVersion Version;
         public readonly NodeInformation NodeInformation;
         public readonly LogInformation LogInformation;
-        public readonly SetULS Other;
+        public readonly SetULS SetULS;
         public readonly MyCyclic MyCyclic;
         public readonly CommonMemory CommonMemory;
         public readonly NetworkInformation NetworkInformation;
@@ -37,7 +37,7 @@ namespace LanriTia.WPFSample.Model
             this.Version = new FLPCIVersion(this);
             this.NodeInformation = new NodeInformation(this);
             this.LogInformation = new LogInformation(this);
-            this.Other = new SetULS(this);
+            this.SetULS = new SetULS(this);
             this.MyCyclic = new MyCyclic(this);
             this.CommonMemory = new CommonMemory(this);
             this.NetworkInformation = new NetworkInformation(this);

@@ -121,8 +121,7 @@ namespace LanriTia.WPFSample.Model
                     return;
                 }
 
-                ushort size1 = nodeInitInfo.Common1Size;
-                ushort[] writeDataC1 = new ushort[size1];
+                ushort[] writeDataC1 = new ushort[nodeInitInfo.Common1Size];
                 // Each area is filled to its own configured length. For example, a Common1Size of
                 // 4 gives four copies of data.
                 for (int index = 0; index < writeDataC1.Length; index++)
@@ -130,8 +129,7 @@ namespace LanriTia.WPFSample.Model
                     writeDataC1[index] = data;
                 }
 
-                ushort size2 = nodeInitInfo.Common2Size;
-                ushort[] writeDataC2 = new ushort[size2];
+                ushort[] writeDataC2 = new ushort[nodeInitInfo.Common2Size];
                 for (int index = 0; index < writeDataC2.Length; index++)
                 {
                     writeDataC2[index] = data;

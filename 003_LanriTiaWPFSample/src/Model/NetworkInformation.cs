@@ -189,7 +189,7 @@ namespace LanriTia.WPFSample.Model
 		{
 			lock (this)
 			{
-				// MultithreadApartmentAttributeを付与していないため、
+				// MTAThreadAttributeを付与していないため、
 				// ロックしておく
 				lock (this.ModelMain)
 				{

@@ -71,7 +71,6 @@ namespace LanriTia.WPFSample.Model
         /// </summary>
         private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)
         {
-            var modelMain = (ModelMain)sender;
             switch (e.PropertyName)
             {
                 case "CanCallFLPCIMethod":

@@ -34,7 +34,7 @@ namespace LanriTia.WPFSample.ViewModel
 			this.Close = new Close(model);
 			this.About = new About(model.Version);
 			this.NodeInfo = new NodeInfo(model.NodeInformation);
-			this.SetULS = new SetULS(model.Other);
+			this.SetULS = new SetULS(model.SetULS);
 			this.LogInformation = new LogInformation(model.LogInformation);
 			this.MyCyclic = new MyCyclic(model.MyCyclic);
 			this.CommonMemory = new CommonMemory(model.CommonMemory);
