@@ -100,8 +100,7 @@ namespace LanriTia.WPFSample.View
             }
             if (element is FrameworkElement)
             {
-                var element2 = element as FrameworkElement;
-                element2.DataContext = dataContext;
+                ((FrameworkElement)element).DataContext = dataContext;
             }
             else
             {
@@ -111,13 +110,13 @@ namespace LanriTia.WPFSample.View
 
         private void OnListenerPropertyChanged(object sender, PropertyChangedEventArgs e)
         {
-            var model = (ViewModelMain)sender;
+            var viewModelMain = (ViewModelMain)sender;
 
             switch (e.PropertyName)
             {
                 // Each change of ErrorMessageToView opens one modal dialog showing its text.
                 case "ErrorMessageToView":
-                    OpenDialog(model.ErrorMessageToView);
+                    OpenDialog(viewModelMain.ErrorMessageToView);
                     break;
             }
         }

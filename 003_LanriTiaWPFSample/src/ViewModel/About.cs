@@ -59,7 +59,7 @@ namespace LanriTia.WPFSample.ViewModel
         }
 
         /// <summary>
-        /// FLPCIdll.dllのバージョンを取得・設定します。
+        /// flpci_mul.dllのバージョンを取得・設定します。
         /// </summary>
         /// <value><c>FLPCIVersion.DLLVersion</c>で新たに設定された値を通知するイベントが呼ばれます。</value>
         public string DLLVersion

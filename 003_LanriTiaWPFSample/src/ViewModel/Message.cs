@@ -50,7 +50,7 @@ namespace LanriTia.WPFSample.ViewModel
 				this.MessageArrived += new System.Collections.Specialized.NotifyCollectionChangedEventHandler(this.OnListenerMessageArrived);
 				System.Collections.Specialized.CollectionChangedEventManager.AddListener(this.Model.ReceivedMessage, this);
 
-				this.MessageArrived2 += new System.ComponentModel.PropertyChangedEventHandler(this.OnListenerMessageArrived2);
+				this.ReceivedMessageChanged += new System.ComponentModel.PropertyChangedEventHandler(this.OnListenerReceivedMessageChanged);
 			}
 			else
 			{
@@ -66,7 +66,7 @@ namespace LanriTia.WPFSample.ViewModel
 
 		public event System.ComponentModel.PropertyChangedEventHandler ModelPropertyChanged;
 		public event System.Collections.Specialized.NotifyCollectionChangedEventHandler MessageArrived;
-		public event System.ComponentModel.PropertyChangedEventHandler MessageArrived2;
+		public event System.ComponentModel.PropertyChangedEventHandler ReceivedMessageChanged;
 
 		public ObservableCollection<MessageToView> MessageToViewList
 		{
@@ -268,7 +268,7 @@ namespace LanriTia.WPFSample.ViewModel
 			else if (managerType == typeof(System.ComponentModel.PropertyChangedEventManager) && sender is LanriTia.WPFSample.Model.Message.MessageToViewModel
 				 && e is System.ComponentModel.PropertyChangedEventArgs)
 			{
-				this.MessageArrived2(sender, (System.ComponentModel.PropertyChangedEventArgs)e);
+				this.ReceivedMessageChanged(sender, (System.ComponentModel.PropertyChangedEventArgs)e);
 			}
 			else
 			{
@@ -396,7 +396,7 @@ namespace LanriTia.WPFSample.ViewModel
 			}
 		}
 
-		private void OnListenerMessageArrived2(object sender, System.ComponentModel.PropertyChangedEventArgs e)
+		private void OnListenerReceivedMessageChanged(object sender, System.ComponentModel.PropertyChangedEventArgs e)
 		{
 			// The sender is the one message that changed, so the list is rebuilt from the model's.
 			this.MessageToViewList = CreateMessageToViewList(this.Model.ReceivedMessage);

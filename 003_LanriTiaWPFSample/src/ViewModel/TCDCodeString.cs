@@ -11,8 +11,7 @@ namespace LanriTia.WPFSample.ViewModel
 	public class TCDCodeString
 	{
 		/// <summary>
-		/// The list order here is the order of the combo box items. Casting 59999 produces a code
-		/// with no named member, so the item's code and its text must be kept in step by hand.
+		/// The list order here is the order of the combo box items.
 		/// </summary>
 		static TCDCodeString()
 		{
@@ -29,7 +28,7 @@ namespace LanriTia.WPFSample.ViewModel
 			AddItem(TCDCode.LogDataClearReq, "ログクリア要求");
 			AddItem(TCDCode.MessageLoopbackReq, "折り返し試験要求");
 			AddItem(TCDCode.ProfileReadReq, "プロファイルリード要求");
-			AddItem((TCDCode)59999, "透過型メッセージ59999");
+			AddItem(TCDCode.TransparentMessage59999, "透過型メッセージ59999");
 
 			// The list is filled once and never grows after this, so the unused capacity is
 			// released.
