@@ -75,7 +75,6 @@ Partial Friend Class MsgReceive
 	' 受信の各パラメタにフォームの表示項目を設定する
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
 		Dim x As Short
-		Dim k As Integer
 		Dim buf As Integer
 		Dim ret As Short
 		Dim msg_cnt As Short
@@ -124,15 +123,15 @@ Partial Friend Class MsgReceive
 		Text6.Text = Str(msg_prm.msg_bc) ' 受信バイト長を表示
 		
 		Select Case msg_prm.msg_tcd ' TCDに対応する表示ルーチンを呼ぶ
-			Case &HFDEC ' RD
+			Case BBW_REQ ' RD
 				If msg_prm.msg_bc > 0 Then
-					buf = b_dsp() ' byte表示
+					b_dsp() ' byte表示
 				End If
-			Case &HFDEE ' WD
+			Case BWW_REQ ' WD
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
-			Case &HFDF0
+			Case NTW_REQ
 				Text7.Text = "Parameter Flag = " & Str(msgrcv.msg_buf(1)) & vbCrLf ' 共通エリア
 				Text7.Text = Text7.Text & "Common1_addr = "
 				' Two-byte fields are little-endian: buf(2)=34h, buf(3)=12h gives 1234h = 4660.
@@ -155,19 +154,19 @@ Partial Friend Class MsgReceive
 				Text7.Text = Text7.Text & d_name
 				Text7.Text = Text7.Text & vbCrLf ' ノード名
 				
-			Case &HFDF7 ' W
+			Case LPB_REQ ' W
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
-			Case &HFEB3 ' WR
+			Case BBR_RSP ' WR
 				If msg_prm.msg_bc > 0 Then
-					buf = b_dsp() ' byte 表示
+					b_dsp() ' byte 表示
 				End If
-			Case &HFEB5 ' W
+			Case BWR_RSP ' W
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
-			Case &HFEB7
+			Case NTR_RSP
 				Text7.Text = "Node Name = "
 				' Names are 10 characters at offsets 0, 10 and 20.
 				For x = 0 To 9
@@ -226,31 +225,30 @@ Partial Friend Class MsgReceive
 				val_buf = msgrcv.msg_buf(55) * 256 + msgrcv.msg_buf(54)
 				Text7.Text = Text7.Text & Str(val_buf) & vbCrLf
 				
-			Case &HFEBB
+			Case PFR_RSP
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
-			Case &HFEBF
+			Case LPB_RSP
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
 				
-			Case &HFEBD
+			Case LGR_RSP
 				If msg_prm.msg_bc > 0 Then
-					buf = l_dsp() ' longword表示
+					l_dsp() ' longword表示
 				End If
 				
 			' Every TCD matched above is larger than 59999, so codes up to 59999 are user MRM
 			' traffic shown as words.
-			Case Is <= 59999 ' ユーザーＭＲＭ通信の場合
+			Case Is <= THR_MSG_MAX ' ユーザーＭＲＭ通信の場合
 				If msg_prm.msg_bc > 0 Then
-					buf = w_dsp() ' word表示
+					w_dsp() ' word表示
 				End If
 				
 			Case Else
 				Text7.Text = " "
 		End Select
-		buf = &H1S
 	End Sub
 	
 	Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
@@ -326,60 +324,51 @@ Partial Friend Class MsgReceive
 		prn_str = prn_str & "BYTE COUNT = " & Str(msg_prm.msg_bc) & vbCrLf
 		
 		Select Case msg_prm.msg_tcd '' TCDの内容によって処理が異なる
-			Case &HFDEC ' RD
+			Case BBW_REQ ' RD
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = b_prn() ' byte表示
+					b_prn() ' byte表示
 				End If
-			Case &HFDEE ' WD
+			Case BWW_REQ ' WD
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn() ' word表示
+					w_prn() ' word表示
 				End If
-			Case &HFDF0 ' プロトコール確認要求
+			Case NTW_REQ ' プロトコール確認要求
 				' Copies whatever Text7 last showed, so the text matches this message only after a
 				' receive with this TCD.
 				prn_str = prn_str & Text7.Text
-			Case &HFDF7 ' W
+			Case LPB_REQ ' W
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn() ' word表示
+					w_prn() ' word表示
 				End If
-			Case &HFEB3 ' WR
+			Case BBR_RSP ' WR
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = b_prn() ' byte 表示
+					b_prn() ' byte 表示
 				End If
-			Case &HFEB5 ' W
+			Case BWR_RSP ' W
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn() ' word表示
+					w_prn() ' word表示
 				End If
-			Case &HFEB7 ' ノード状態一括通告
+			Case NTR_RSP ' ノード状態一括通告
 				prn_str = prn_str & Text7.Text
 				
-			Case &HFEBB ' リード
+			Case PFR_RSP ' リード
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn()
+					w_prn()
 				End If
 				
-			Case &HFEBF ' ライト
+			Case LPB_RSP ' ライト
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn()
+					w_prn()
 				End If
 				
-			Case &HFEBD ' ロングワードリード
+			Case LGR_RSP ' ロングワードリード
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = l_prn()
+					l_prn()
 				End If
 				
-			Case Is <= 59999 ' ユーザーＭＲＭ通信の場合
+			Case Is <= THR_MSG_MAX ' ユーザーＭＲＭ通信の場合
 				If msg_prm.msg_bc > 0 Then
-					Dim buf As Integer
-					buf = w_prn() ' word印字
+					w_prn() ' word印字
 				End If
 		End Select
 		

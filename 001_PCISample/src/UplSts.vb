@@ -5,11 +5,9 @@ Friend Class UplSts
 	
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         Dim ret_cd As Int16
-        Dim val_sts As Integer
         ' Val reads hex up to the first non-hex character, so "1G" sends 1 and empty text sends 0;
         ' a value past 16 bits is a parameter error.
         Try
-            val_sts = Val("&H" & Text1.Text)
             ret_cd = SetUplStatus(CType(Val("&H" & Text1.Text), Short), dev_no)
         Catch ex As OverflowException
             MsgBox("パラメタエラー")
